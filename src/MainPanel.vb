@@ -133,6 +133,9 @@ Public Class MainPanel
             ' is given the headers for each list.
             lvGone.Clear()
             lvDiff.Clear()
+            listNew.Clear()
+            listGone.Clear()
+            listDiff.Clear()
             lblICAO_Changed.Text = "New ICAO"
             lblNew.Text = "New"
             lblGone.Text = "Deleted"
@@ -205,7 +208,7 @@ Public Class MainPanel
                         ' A negative result is the complement of the insertion point, so -old - 1
                         ' is the first entry sorting after the key. For example, -6 gives index 5.
                         ' AndAlso makes the range check run before that entry is read.
-                        If old < 0 AndAlso -old < listBase.Count AndAlso listBase(-old - 1).StartsWith(sAP_new) Then
+                        If old < 0 AndAlso -old - 1 < listBase.Count AndAlso listBase(-old - 1).StartsWith(sAP_new) Then
                             old = -old - 1
                         End If
                         If old >= 0 Then
@@ -272,47 +275,51 @@ Public Class MainPanel
                         apListBase.Add(New Airport(listBase, i))
                         Application.DoEvents()
                     Next
-                    ' Both lists are walked together in ICAO order, and nUp advances on every
-                    ' pass.
-                    While nUp < apListUp.Count And nBase < apListBase.Count
-                        If apListUp(nUp).ICAO.Equals(apListBase(nBase).ICAO) Then
+                    ' Both lists are walked together in ICAO order until both have run out, and
+                    ' nUp advances on every pass.
+                    While nUp < apListUp.Count Or nBase < apListBase.Count
+                        If nUp < apListUp.Count AndAlso nBase < apListBase.Count AndAlso apListUp(nUp).ICAO.Equals(apListBase(nBase).ICAO) Then
                             toLV(listDiff, apListUp(nUp), apListBase(nBase))
                             nUp += 1
                             nBase += 1
                         Else
                             Dim n As Integer
-                            ' When a VB For loop runs out, the counter ends one step past the
-                            ' limit, so n is -1 if no ICAO matched.
-                            For n = apListUp.Count - 1 To 0 Step -1
-                                If apListUp(n).ICAO.Equals(apListBase(nBase).ICAO) Then
-                                    Exit For
+                            If nBase < apListBase.Count Then
+                                ' When a VB For loop runs out, the counter ends one step past the
+                                ' limit, so n is -1 if no ICAO matched.
+                                For n = apListUp.Count - 1 To 0 Step -1
+                                    If apListUp(n).ICAO.Equals(apListBase(nBase).ICAO) Then
+                                        Exit For
+                                    End If
+                                Next
+                                If n >= 0 Then
+                                    'FSX version has a different order, neither new nor deleted
+                                    If n > nUp Then
+                                        toLV(listDiff, apListUp(n), apListBase(nBase))
+                                    End If
+                                    nBase += 1
+                                Else
+                                    'Has been deleted from FSX version
+                                    toLV(listGone, apListBase(nBase))
+                                    apListGone.Add(apListBase(nBase))
+                                    nBase += 1
                                 End If
-                            Next
-                            If n >= 0 Then
-                                'FSX version has a different order, neither new nor deleted
-                                If n > nUp Then
-                                    toLV(listDiff, apListUp(n), apListBase(nBase))
-                                End If
-                                nBase += 1
-                            Else
-                                'Has been deleted from FSX version
-                                toLV(listGone, apListBase(nBase))
-                                apListGone.Add(apListBase(nBase))
-                                nBase += 1
                             End If
 
-                            'See if the upgrade version has a new entry
-                            For n = apListBase.Count - 1 To 0 Step -1
-                                ' This checks whether the current upgrade ICAO appears anywhere in
-                                ' the base list. If it doesn't, the airport is new.
-                                If apListUp(nUp).ICAO.Equals(apListBase(n).ICAO) Then
-                                    Exit For
+                            If nUp < apListUp.Count Then
+                                'See if the upgrade version has a new entry
+                                For n = apListBase.Count - 1 To 0 Step -1
+                                    ' This checks whether the current upgrade ICAO appears anywhere in
+                                    ' the base list. If it doesn't, the airport is new.
+                                    If apListUp(nUp).ICAO.Equals(apListBase(n).ICAO) Then
+                                        Exit For
+                                    End If
+                                Next
+                                If n < 0 Then
+                                    'It is a new entry in the upgrade file
+                                    toLV(listNew, apListUp(nUp))
+                                    apListNew.Add(apListUp(nUp))
                                 End If
-                            Next
-                            If n < 0 Then
-                                'It is a new entry in the upgrade file
-                                toLV(listNew, apListUp(nUp))
-                                apListNew.Add(apListUp(nUp))
                             End If
                         End If
 
