@@ -159,8 +159,9 @@ Public Class ProgressBar
     ''' </summary>
     Public Shared Sub CloseProgressBar_1()
         If Not (frmProgressBar_1 Is Nothing) Then
-            frmProgressBar_1.Close()
+            Dim pb As ProgressBar = frmProgressBar_1
             frmProgressBar_1 = Nothing
+            pb.Close()
         End If
         If Not (tmrPB_1 Is Nothing) Then
             tmrPB_1.Enabled = False
@@ -169,8 +170,9 @@ Public Class ProgressBar
     End Sub
     Public Shared Sub CloseProgressBar_2()
         If Not (frmProgressBar_2 Is Nothing) Then
-            frmProgressBar_2.Close()
+            Dim pb As ProgressBar = frmProgressBar_2
             frmProgressBar_2 = Nothing
+            pb.Close()
         End If
         If Not (tmrPB_2 Is Nothing) Then
             tmrPB_2.Enabled = False
@@ -186,8 +188,15 @@ Public Class ProgressBar
         CenterInform(Me)
     End Sub
     Private Sub Form_Closing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles Me.FormClosing
-        If sender Is Nothing Then
-            CloseProgressBars()
+        ' CloseProgressBar_1 and _2 let go of their form before closing it, so a form still held
+        ' by its slot is being closed by the user: the slot is freed and the work aborted, as with
+        ' the Abort button.
+        If sender Is frmProgressBar_1 Then
+            frmProgressBar_1 = Nothing
+            bAbort = True
+        ElseIf sender Is frmProgressBar_2 Then
+            frmProgressBar_2 = Nothing
+            bAbort = True
         End If
     End Sub
     ''' <summary>

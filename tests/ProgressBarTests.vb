@@ -29,6 +29,9 @@ Public Class ProgressBarTests
         Assert.Null(Shown())
         Pump(600)
         Assert.Equal({"Comparing", "20", "5"}, {Shown().lblInform.Text, Shown().pbPB.Maximum.ToString(), Shown().pbPB.Value.ToString()})
+        ProgressBar.CloseProgressBar_1()
+        Assert.Null(Shown())
+        Assert.False(bAbort)
     End Sub
 
     <Fact>
@@ -40,13 +43,23 @@ Public Class ProgressBarTests
     End Sub
 
     <Fact>
-    Public Sub AbortClosesSlot1AndSetsTheFlag()
+    Public Sub AbortOrTheCloseButtonClosesSlot1AndSetsTheFlag()
         ProgressBar.NewProgressBar_1(10, "Loading", "Test")
         Pump(800)
         Shown().btnAbort.PerformClick()
         Assert.Null(Shown())
         Assert.False(ProgressBar.IsProgressBarOpen_1())
         Assert.True(bAbort)
+
+        ' The title-bar close button frees the slot too, so the next call opens a window again
+        ProgressBar.NewProgressBar_1(10, "Loading", "Test")
+        Pump(800)
+        Shown().Close()
+        Assert.False(ProgressBar.IsProgressBarOpen_1())
+        Assert.True(bAbort)
+        ProgressBar.NewProgressBar_1(10, "Again", "Test")
+        Pump(800)
+        Assert.Equal("Again", Shown().lblInform.Text)
     End Sub
 
 End Class
