@@ -66,6 +66,7 @@ Public Class MainPanel
                     ' Unchecking raises CheckedChanged again, which the Checked test above
                     ' ignores.
                     CType(sender, RadioButton).Checked = False
+                    EnableControls()
                     Exit Sub
                 End If
                 If rslt = MsgBoxResult.Yes Then
@@ -229,16 +230,13 @@ Public Class MainPanel
                                         old_ok = old
                                         Exit While
                                     End If
-                                    ' Once one location candidate is held, any later entry in the
-                                    ' group that has another ICAO and another name cancels it,
-                                    ' whatever its distance.
-                                    If old_ok >= 0 Then
-                                        'More than one candidate by location, so none is certain
-                                        old_ok = -1
-                                        Exit While
-                                    End If
                                     'See if there are likely candidates, based on location
                                     If CoarseDistance_Deg2M(apListUp(nUpNdx).Lat, apListUp(nUpNdx).Lon, ap.Lat, ap.Lon) * 0.0005399055165346063 < 1 Then
+                                        If old_ok >= 0 Then
+                                            'More than one candidate by location, so none is certain
+                                            old_ok = -1
+                                            Exit While
+                                        End If
                                         old_ok = old
                                     End If
                                 End If
