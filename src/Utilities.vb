@@ -10,7 +10,7 @@ Imports System.IO
 ''' </summary>
 Module Utilities
 
-    ' Set by the progress window's Abort button, cleared by each NewProgressBar call
+    ' Set by the progress window's Abort or title-bar close button, cleared by each NewProgressBar call
     Friend bAbort As Boolean = False
 
     Friend Function FileExists(ByVal sPath As String, ByVal bInform As Boolean) As Boolean
