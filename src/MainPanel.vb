@@ -468,11 +468,10 @@ Public Class MainPanel
     ''' </summary>
     Private Function SectorFromPosition(ByRef nLat As Double, ByRef nLon As Double) As UInt32
 
-        Dim sctrLat As UInt32 = CUInt(Math.Truncate((1.5707963267948966 - nLat * 0.017453292519943295) * 81.48733086305042))
-        Dim sctrLon As UInt16 = CUShort(Math.Truncate((3.141592653589793 + nLon * 0.017453292519943295) * 61.11549814728781))
-        Dim sctrID As UInt32 = (sctrLat << 16) + sctrLon
+        Dim sctrLat As UInt32 = CUInt(Math.Truncate((Math.PI / 2 - nLat * (Math.PI / 180)) * 81.48733086305042))
+        Dim sctrLon As UInt16 = CUShort(Math.Truncate((Math.PI + nLon * (Math.PI / 180)) * 61.11549814728781))
 
-        Return sctrID
+        Return (sctrLat << 16) + sctrLon
 
     End Function
 
