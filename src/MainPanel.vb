@@ -88,7 +88,7 @@ Public Class MainPanel
     Private Sub rbUpgrade_CheckedChanged(sender As Object, e As EventArgs) Handles rbUpgrade_PV5.CheckedChanged, rbUpgrade_FSX.CheckedChanged
 
         If CType(sender, RadioButton).Checked Then
-            If sender Is rbUpgrade_FSX And CType(sender, RadioButton).Checked Then
+            If sender Is rbUpgrade_FSX Then
                 sUpgrade = "FSX"
             Else
                 sUpgrade = "PV5"
