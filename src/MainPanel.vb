@@ -327,7 +327,7 @@ Public Class MainPanel
                 End If
             End If
 
-            Dim sTypeInd As String
+            Dim sLocation As String
             Dim nClosest As Integer
             Dim dist As Double
             Dim minDist As Double
@@ -335,9 +335,9 @@ Public Class MainPanel
             For n As Integer = apListNew.Count - 1 To 0 Step -1
 
                 'Now look for ICAO changes or updates to some really old entries
-                sTypeInd = apListNew(n).Country & "|" & apListNew(n).Region & "|" & apListNew(n).City
+                sLocation = apListNew(n).Country & "|" & apListNew(n).Region & "|" & apListNew(n).City
                 For x = apListGone.Count - 1 To 0 Step -1
-                    If sTypeInd.Equals(apListGone(x).Country & "|" & apListGone(x).Region & "|" & apListGone(x).City, StringComparison.OrdinalIgnoreCase) Then
+                    If sLocation.Equals(apListGone(x).Country & "|" & apListGone(x).Region & "|" & apListGone(x).City, StringComparison.OrdinalIgnoreCase) Then
                         Exit For
                     End If
                     Application.DoEvents()
